@@ -53,6 +53,45 @@ Public MustInherit Class clsDatabaseScript
         Next
     End Sub
 
+    ''' <summary>
+    ''' Names of the objects of one sysobjects xtype.
+    ''' </summary>
+    Public Shared Function GetListByXType(ByVal cnn As SqlConnection, ByVal xtype As String) As List(Of String)
+        Dim cmd As New SqlCommand(" select name from sysobjects o where 1 = 1 and o.xtype = @xtype", cnn)
+        cmd.Parameters.AddWithValue("@xtype", xtype)
+        Dim dt As New DataTable
+        Dim da As New SqlDataAdapter(cmd)
+        da.Fill(dt)
+
+        Dim lst As New List(Of String)
+        For Each dr As DataRow In dt.Rows
+            lst.Add(dr("name"))
+        Next
+
+        Return lst
+    End Function
+
+    ''' <summary>
+    ''' Writes the sp_helptext script of each object into the folder tipo, as far as the trial limit.
+    ''' </summary>
+    Public Shared Function HelpTextScriptsToFile(ByVal cnn As SqlConnection, ByVal nombreDirectorio As String, _
+            ByVal tipo As String, ByVal etiqueta As String, ByVal lstObjetos As List(Of String), _
+            ByRef grabbedScripts As Long) As Boolean
+
+        Dim rutaTipo As String = CreaDirectorioTipoObjeto(nombreDirectorio, tipo)
+
+        For Each objeto As String In lstObjetos
+            grabbedScripts += 1
+            frmMain.SetLabel("Grabbing " & etiqueta & " " & objeto)
+            ScriptToFile(clsStoredProcedure.GetScript(cnn, objeto), rutaTipo, objeto)
+            If Not clsVersion.IsFullVersion And grabbedScripts >= clsVersion.GetScriptLimit Then
+                Return True
+            End If
+        Next
+
+        Return True
+    End Function
+
     Public Function GetNombre() As String
         Return nombre
     End Function

@@ -16,8 +16,9 @@ Public Class frmConfig
 #Region "Botones"
 
     Private Sub cmdCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancelar.Click
-        ' Hiding, not disposing, lets Ini show this same instance again.
-        Me.Hide()
+        ' A DialogResult hides the form without disposing it, so Ini can show this same instance again.
+        ' Under Mono, Hide alone would leave frmMain disabled.
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 
     Private Sub cmdDetectWinMerge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDetectWinMerge.Click
@@ -30,8 +31,10 @@ Public Class frmConfig
     End Sub
 
     Private Sub cmdAceptar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAceptar.Click
+        clsConfig.tempFolder = txtFolder.Text
+        clsConfig.WinMergePath = txtWinMerge.Text
         clsConfig.GuardarConfig()
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub cmdBrowseFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowseFolder.Click

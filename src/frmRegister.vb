@@ -14,8 +14,8 @@ Public Class frmRegister
 
         'Close registration form if it is the full version
         If clsVersion.IsFullVersion Then
-            ' Hiding a modal form ends its ShowDialog call; a trial user stays on this form.
-            Hide()
+            ' A DialogResult hides a modal form and ends its ShowDialog call; a trial user stays on this form.
+            DialogResult = DialogResult.OK
         End If
 
     End Sub

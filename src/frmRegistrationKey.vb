@@ -13,7 +13,7 @@ Public Class frmRegistrationKey
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\DatabaseCompare", "Version", "Full")
         frmMain.SetVersion()
         MessageBox.Show("Thanks for buying this product. We appreciate your support.")
-        ' Hiding ends the ShowDialog call made in Ini.
-        Me.Hide()
+        ' A DialogResult hides the form and ends the ShowDialog call made in Ini.
+        Me.DialogResult = DialogResult.OK
     End Sub
 End Class
