@@ -1,0 +1,74 @@
+<Collection("Bases")>
+Public Class DatabaseJobsTests
+    Private ReadOnly carpeta As String
+
+    Public Sub New()
+        carpeta = CarpetaNueva()
+        Responder()
+        clsServer.ClearServerList()
+    End Sub
+
+    Private Shared ReadOnly Todos As New List(Of String) From {"Tables", "Views", "StoredProcedures", "Functions"}
+
+    <Fact>
+    Public Sub TestConnectionCountsTheObjectsAndRefreshListsTheDatabases()
+        Dim errMsg As String = ""
+        Assert.True(clsConexionBD.TestConexion(BasesFixture.Servidor, "base_a", BasesFixture.Usuario, BasesFixture.Clave, LoginType.UserPass, errMsg))
+        Assert.Equal({"Connection succesful.  5 objects detected."}, Mensajes)
+
+        Assert.True(clsConexionBD.UpdateDatabaseList(BasesFixture.Servidor, BasesFixture.Usuario, BasesFixture.Clave, LoginType.UserPass, errMsg))
+        Dim bases As ICollection(Of String) = clsServer.GetServer(BasesFixture.Servidor).GetDatabaseList.Keys
+        Assert.Contains("base_b", bases)
+        Assert.DoesNotContain("master", bases)
+        Assert.True(IO.File.Exists("connStrings.xml"))
+    End Sub
+
+    <Fact>
+    Public Sub GrabWritesTheFourFoldersWithTheDefinitions()
+        Dim destino As String = IO.Path.Combine(carpeta, "scripts")
+        Dim dat As ctlDatabaseConfig = BasesFixture.Panel("base_a")
+        dat.ShowDestinationFolder(True)
+        dat.txtDestinationFolder.Text = destino
+        Dim grabbed As Long = 0
+
+        Assert.True(dat.GeneraScriptsTextFile(Todos, 1, "", True, grabbed))
+
+        Assert.Equal(5, grabbed)
+        Dim tabla As String = IO.File.ReadAllText(IO.Path.Combine(destino, "Tables", "orders.sql"))
+        Assert.StartsWith("CREATE TABLE orders" & vbCrLf & "(" & vbCrLf & vbTab & "id INTEGER NOT NULL IDENTITY(1,1), " & vbCrLf, tabla)
+        Assert.Contains(vbTab & "customer CHARACTER VARYING(40) NOT NULL, " & vbCrLf & vbTab & "note TEXT NULL, " & vbCrLf & vbTab & "CONSTRAINT orders_pkey PRIMARY KEY (id)" & vbCrLf & ")", tabla)
+        Assert.Contains(vbTab & "CONSTRAINT pk_lines PRIMARY KEY (order_id, line)", IO.File.ReadAllText(IO.Path.Combine(destino, "Tables", "lines.sql")))
+        Assert.Equal("CREATE VIEW big_orders AS" & vbLf & " SELECT orders.id," & vbLf & "    orders.customer" & vbLf & "   FROM orders" & vbLf & "  WHERE orders.id > 10;" & vbLf & Environment.NewLine, _
+            IO.File.ReadAllText(IO.Path.Combine(destino, "Views", "big_orders.sql")))
+        Assert.StartsWith("CREATE OR REPLACE FUNCTION public.twice(x integer)" & vbLf, IO.File.ReadAllText(IO.Path.Combine(destino, "Functions", "twice.sql")))
+        Assert.StartsWith("CREATE OR REPLACE PROCEDURE public.touch()" & vbLf, IO.File.ReadAllText(IO.Path.Combine(destino, "StoredProcedures", "touch.sql")))
+        ' The folder used is kept for the database.
+        Assert.Equal(destino, clsServer.GetServer(BasesFixture.Servidor).GetDatabase("base_a").GetRutaFolder)
+    End Sub
+
+    <Fact>
+    Public Sub AWrongPasswordIsRefusedAndNothingIsWritten()
+        Dim destino As String = IO.Path.Combine(carpeta, "scripts")
+        Dim grabbed As Long = 0
+
+        Assert.False(BasesFixture.Panel("base_a", "wrong").GeneraScriptsTextFile(Todos, 1, destino, False, grabbed))
+
+        Assert.Single(Mensajes)
+        Assert.StartsWith("Cannot establish connection: Login failed for user '" & BasesFixture.Usuario & "'.", Mensajes(0))
+        Assert.False(IO.Directory.Exists(destino))
+        Assert.Null(clsServer.GetServer(BasesFixture.Servidor))
+    End Sub
+
+    <Fact>
+    Public Sub TheTrialGrabsNoMoreThanItsLimit()
+        Dim destino As String = IO.Path.Combine(carpeta, "scripts")
+        Dim grabbed As Long = 0
+
+        Assert.True(BasesFixture.Panel("base_muchas").GeneraScriptsTextFile(New List(Of String) From {"Tables"}, 1, destino, False, grabbed))
+
+        Assert.False(clsVersion.IsFullVersion)
+        Assert.Equal(clsVersion.GetScriptLimit, grabbed)
+        Assert.Equal(clsVersion.GetScriptLimit, IO.Directory.GetFiles(IO.Path.Combine(destino, "Tables")).Length)
+    End Sub
+
+End Class
