@@ -43,14 +43,18 @@ Public Class BasesFixture
     ''' </summary>
     Public Shared Function Panel(ByVal base As String, Optional ByVal clave As String = Nothing) As ctlDatabaseConfig
         Dim dat As New ctlDatabaseConfig("1")
+        Llenar(dat, base, clave)
+        dat.ShowDestinationFolder(False)
+        Return dat
+    End Function
+
+    Public Shared Sub Llenar(ByVal dat As ctlDatabaseConfig, ByVal base As String, Optional ByVal clave As String = Nothing)
         dat.cmbServer.Text = Servidor
         dat.cmbDatabase.Text = base
         dat.radNotTrusted.Checked = True
         dat.txtUser.Text = Usuario
         dat.txtPass.Text = If(clave, BasesFixture.Clave)
-        dat.ShowDestinationFolder(False)
-        Return dat
-    End Function
+    End Sub
 End Class
 
 <CollectionDefinition("Bases")>
