@@ -30,6 +30,17 @@ Public Class ctlDatabaseConfig
 		Return Me.txtDestinationFolder.Text
 	End Function
 
+	Public Function GetConnString() As String
+		Dim connString As New clsConnString
+		connString.ServerName = Me.cmbServer.Text
+		connString.Database = Me.cmbDatabase.Text
+		connString.IsTrusted = Me.radTrusted.Checked
+		connString.User = Me.txtUser.Text
+		connString.Pass = Me.txtPass.Text
+		connString.SetConnString()
+		Return connString.ConnString
+	End Function
+
 	Private Function EjecutarThread(ByRef grabbedScripts As Long) As Boolean
 		Dim retVal As Boolean
 

@@ -32,6 +32,7 @@ Partial Class frmMain
         Me.cmdAction = New System.Windows.Forms.Button()
         Me.cmdConfig = New System.Windows.Forms.Button()
         Me.cmdWebSite = New System.Windows.Forms.LinkLabel()
+        Me.cmdRowCount = New System.Windows.Forms.Button()
         Me.grpActions.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -135,12 +136,23 @@ Partial Class frmMain
         Me.cmdWebSite.TabStop = True
         Me.cmdWebSite.Text = "Visit web site"
         '
+        'cmdRowCount
+        '
+        Me.cmdRowCount.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdRowCount.Location = New System.Drawing.Point(212, 318)
+        Me.cmdRowCount.Name = "cmdRowCount"
+        Me.cmdRowCount.Size = New System.Drawing.Size(98, 23)
+        Me.cmdRowCount.TabIndex = 7
+        Me.cmdRowCount.Text = "Row count"
+        Me.cmdRowCount.UseVisualStyleBackColor = True
+        '
         'frmMain
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.ClientSize = New System.Drawing.Size(326, 343)
+        Me.Controls.Add(Me.cmdRowCount)
         Me.Controls.Add(Me.cmdWebSite)
         Me.Controls.Add(Me.cmdConfig)
         Me.Controls.Add(Me.grpActions)
@@ -167,5 +179,6 @@ Partial Class frmMain
     Friend WithEvents cmdConfig As System.Windows.Forms.Button
     Friend WithEvents cmdBuy As System.Windows.Forms.Button
     Friend WithEvents cmdWebSite As System.Windows.Forms.LinkLabel
+    Friend WithEvents cmdRowCount As System.Windows.Forms.Button
 
 End Class

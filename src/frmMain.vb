@@ -13,6 +13,7 @@ Public Class frmMain
     Public Sub SetModo(ByVal compare As Boolean)
         'Se aplica al modo comparar
         cmdConfig.BackColor = Color.LightGray
+        cmdRowCount.Visible = compare
 
         If compare Then
             'Is compare
@@ -258,6 +259,15 @@ Public Class frmMain
         SetModo(False)
         flow.Refresh()
         Me.Refresh()
+    End Sub
+
+    ''' <summary>
+    ''' Compares the row count of every table of both databases
+    ''' </summary>
+    Private Sub cmdRowCount_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRowCount.Click
+        If dat1.ValidarParametros() AndAlso dat2.ValidarParametros() Then
+            frmRowCount.Ini(dat1.cmbServer.Text, dat2.cmbServer.Text, dat1.GetConnString, dat2.GetConnString)
+        End If
     End Sub
 
     Private Sub cmdConfig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdConfig.Click

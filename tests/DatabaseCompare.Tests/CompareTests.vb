@@ -30,9 +30,13 @@ Public Class CompareTests
         Forms.frmMain.Close()
     End Sub
 
-    Private Function Comparar(ByVal base1 As String, ByVal base2 As String) As String
+    Private Sub Elegir(ByVal base1 As String, ByVal base2 As String)
         BasesFixture.Llenar(Forms.frmMain.flow.Controls(0), base1)
         BasesFixture.Llenar(Forms.frmMain.flow.Controls(1), base2)
+    End Sub
+
+    Private Function Comparar(ByVal base1 As String, ByVal base2 As String) As String
+        Elegir(base1, base2)
         Forms.frmMain.cmdAction.PerformClick()
         Dim espera As Date = Now.AddSeconds(20)
         While Not IO.File.Exists(salida) AndAlso Now < espera
@@ -67,6 +71,19 @@ Public Class CompareTests
         Assert.Single(Mensajes)
         Assert.StartsWith("The trial version grabs only " & clsVersion.GetScriptLimit & " scripts", Mensajes(0))
         Assert.Equal(clsVersion.GetScriptLimit, IO.Directory.GetFiles(IO.Path.Combine(carpeta, "temp", "data2", "Tables")).Length)
+    End Sub
+
+    <Fact>
+    Public Sub RowCountListsEveryTableOfBothDatabases()
+        Elegir("base_a", "base_b")
+        Forms.frmMain.cmdRowCount.PerformClick()
+
+        Dim filas = From item As ListViewItem In Forms.frmRowCount.lst.Items
+                    Select String.Join(" ", From s As ListViewItem.ListViewSubItem In item.SubItems Select s.Text)
+        Assert.Equal({"lines 2 1 Distinct", "orders 3 3 Same", "refunds N/A 0 N/A"}, filas.ToArray())
+        Assert.Equal("Comparison completed", Forms.frmRowCount.lblStatus.Text)
+        Assert.Empty(Mensajes)
+        Forms.frmRowCount.cmdCancel.PerformClick()
     End Sub
 
 End Class
