@@ -24,6 +24,13 @@ Public Class DatabaseJobsTests
     End Sub
 
     <Fact>
+    Public Sub TestConnectionWithTheTrustedLogin()
+        Dim errMsg As String = ""
+        Assert.True(clsConexionBD.TestConexion(BasesFixture.Servidor, "base_a", "", "", LoginType.Trusted, errMsg))
+        Assert.Equal({"Connection succesful.  5 objects detected."}, Mensajes)
+    End Sub
+
+    <Fact>
     Public Sub GrabWritesTheFourFoldersWithTheDefinitions()
         Dim destino As String = IO.Path.Combine(carpeta, "scripts")
         Dim dat As ctlDatabaseConfig = BasesFixture.Panel("base_a")
