@@ -65,6 +65,19 @@ Public Class CompareTests
     End Sub
 
     <Fact>
+    Public Sub ACompareThatCannotConnectStopsBeforeWinMerge()
+        Elegir("base_a", "base_b")
+        CType(Forms.frmMain.flow.Controls(1), ctlDatabaseConfig).txtPass.Text = "wrong"
+        Forms.frmMain.cmdAction.PerformClick()
+
+        Assert.Single(Mensajes)
+        Assert.StartsWith("Cannot establish connection: Login failed", Mensajes(0))
+        Assert.False(IO.File.Exists(salida))
+        Assert.False(IO.Directory.Exists(IO.Path.Combine(carpeta, "temp", "data2")))
+        Assert.True(Forms.frmMain.cmdAction.Enabled)
+    End Sub
+
+    <Fact>
     Public Sub TheTrialLimitMessageShowsOnceAfterBothDatabases()
         Comparar("base_muchas", "base_muchas")
 
@@ -84,6 +97,13 @@ Public Class CompareTests
         Assert.Equal("Comparison completed", Forms.frmRowCount.lblStatus.Text)
         Assert.Empty(Mensajes)
         Forms.frmRowCount.cmdCancel.PerformClick()
+
+        ' A database that can't be reached ends the list with the error.
+        CType(Forms.frmMain.flow.Controls(1), ctlDatabaseConfig).txtPass.Text = "wrong"
+        Forms.frmMain.cmdRowCount.PerformClick()
+        Assert.StartsWith("Error: Login failed", Forms.frmRowCount.lblStatus.Text)
+        Assert.Empty(Forms.frmRowCount.lst.Items)
+        Assert.True(Forms.frmRowCount.cmdCancel.Enabled)
     End Sub
 
 End Class

@@ -26,8 +26,9 @@ Public Class DatabaseJobsTests
     <Fact>
     Public Sub TestConnectionWithTheTrustedLogin()
         Dim errMsg As String = ""
-        Assert.True(clsConexionBD.TestConexion(BasesFixture.Servidor, "base_a", "", "", LoginType.Trusted, errMsg))
+        Dim conectado As Boolean = clsConexionBD.TestConexion(BasesFixture.Servidor, "base_a", "", "", LoginType.Trusted, errMsg)
         Assert.Equal({"Connection succesful.  5 objects detected."}, Mensajes)
+        Assert.True(conectado)
     End Sub
 
     <Fact>
@@ -49,8 +50,34 @@ Public Class DatabaseJobsTests
             IO.File.ReadAllText(IO.Path.Combine(destino, "Views", "big_orders.sql")))
         Assert.StartsWith("CREATE OR REPLACE FUNCTION public.twice(x integer)" & vbLf, IO.File.ReadAllText(IO.Path.Combine(destino, "Functions", "twice.sql")))
         Assert.StartsWith("CREATE OR REPLACE PROCEDURE public.touch()" & vbLf, IO.File.ReadAllText(IO.Path.Combine(destino, "StoredProcedures", "touch.sql")))
-        ' The folder used is kept for the database.
-        Assert.Equal(destino, clsServer.GetServer(BasesFixture.Servidor).GetDatabase("base_a").GetRutaFolder)
+        ' The folder used is kept: a new panel takes the known server's login, and the database's folder.
+        Dim otro As New ctlDatabaseConfig("")
+        otro.cmbServer.Text = BasesFixture.Servidor
+        Assert.True(otro.radNotTrusted.Checked)
+        Assert.Equal(BasesFixture.Usuario, otro.txtUser.Text)
+        otro.cmbDatabase.SelectedIndex = 0
+        Assert.Equal("base_a", otro.cmbDatabase.Text)
+        Assert.Equal(destino, otro.txtDestinationFolder.Text)
+    End Sub
+
+    <Fact>
+    Public Sub APanelReportsTheFirstMissingField()
+        Dim dat As ctlDatabaseConfig = BasesFixture.Panel("")
+        dat.cmbServer.Text = " "
+        Assert.False(dat.ValidarParametros())
+        dat.cmbServer.Text = BasesFixture.Servidor
+        Assert.False(dat.ValidarParametros())
+        Assert.True(dat.ValidarParametros(True))
+        dat.cmbDatabase.Text = "base_a"
+        dat.txtPass.Text = ""
+        Assert.False(dat.ValidarParametros())
+        dat.txtUser.Text = ""
+        Assert.False(dat.ValidarParametros())
+        dat.radTrusted.Checked = True
+        Assert.True(dat.ValidarParametros())
+
+        Assert.Equal({"You must add the server address", "You must add the database name", _
+                      "You must add password to not trusted connection", "You must add user name to not trusted connection"}, Mensajes)
     End Sub
 
     <Fact>
