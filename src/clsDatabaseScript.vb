@@ -72,7 +72,8 @@ Public MustInherit Class clsDatabaseScript
     End Function
 
     ''' <summary>
-    ''' Writes the sp_helptext script of each object into the folder tipo, as far as the trial limit.
+    ''' Writes the sp_helptext script (clsStoredProcedure.GetScript) of each procedure, view or
+    ''' function into the folder tipo, as far as the trial limit.
     ''' </summary>
     Public Shared Function HelpTextScriptsToFile(ByVal cnn As SqlConnection, ByVal nombreDirectorio As String, _
             ByVal tipo As String, ByVal etiqueta As String, ByVal lstObjetos As List(Of String), _

@@ -43,19 +43,7 @@ Public Class clsStoredProcedure
     Public Shared Function ScriptsToFile(ByVal cnn As SqlConnection, ByVal nombreDirectorio As String, _
             ByRef grabbedScripts As Long) As Boolean
 
-        Dim rutaTipo As String = CreaDirectorioTipoObjeto(nombreDirectorio, "StoredProcedures")
-        Dim lstStoredProcedures As List(Of String) = GetList(cnn)
-
-        For Each sp As String In lstStoredProcedures
-            grabbedScripts += 1
-            frmMain.SetLabel("Grabbing SP " & sp)
-            ScriptToFile(GetScript(cnn, sp), rutaTipo, sp)
-            If Not clsVersion.IsFullVersion And grabbedScripts >= clsVersion.GetScriptLimit Then
-                Return True
-            End If
-        Next
-
-        Return True
+        Return HelpTextScriptsToFile(cnn, nombreDirectorio, "StoredProcedures", "SP", GetList(cnn), grabbedScripts)
     End Function
 
 End Class
