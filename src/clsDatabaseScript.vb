@@ -82,12 +82,12 @@ Public MustInherit Class clsDatabaseScript
         Dim rutaTipo As String = CreaDirectorioTipoObjeto(nombreDirectorio, tipo)
 
         For Each objeto As String In lstObjetos
-            grabbedScripts += 1
-            frmMain.SetLabel("Grabbing " & etiqueta & " " & objeto)
-            ScriptToFile(clsStoredProcedure.GetScript(cnn, objeto), rutaTipo, objeto)
             If Not clsVersion.IsFullVersion And grabbedScripts >= clsVersion.GetScriptLimit Then
                 Return True
             End If
+            grabbedScripts += 1
+            frmMain.SetLabel("Grabbing " & etiqueta & " " & objeto)
+            ScriptToFile(clsStoredProcedure.GetScript(cnn, objeto), rutaTipo, objeto)
         Next
 
         Return True

@@ -66,12 +66,12 @@ Public Class clsTable
         Dim lstTables As List(Of String) = GetList(cnn)
 
         For Each table As String In lstTables
-            grabbedScripts += 1
-            frmMain.SetLabel("Grabbing table " & table)
-            ScriptToFile(GetScript(cnn, table), rutaTipo, table)
             If Not clsVersion.IsFullVersion And grabbedScripts >= clsVersion.GetScriptLimit Then
                 Return True
             End If
+            grabbedScripts += 1
+            frmMain.SetLabel("Grabbing table " & table)
+            ScriptToFile(GetScript(cnn, table), rutaTipo, table)
         Next
 
         Return True

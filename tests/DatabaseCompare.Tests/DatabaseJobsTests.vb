@@ -98,11 +98,11 @@ Public Class DatabaseJobsTests
         Dim destino As String = IO.Path.Combine(carpeta, "scripts")
         Dim grabbed As Long = 0
 
-        Assert.True(BasesFixture.Panel("base_muchas").GeneraScriptsTextFile(New List(Of String) From {"Tables"}, 1, destino, False, grabbed))
+        Assert.True(BasesFixture.Panel("base_muchas").GeneraScriptsTextFile(New List(Of String) From {"Tables", "Views"}, 1, destino, False, grabbed))
 
         Assert.False(clsVersion.IsFullVersion)
         Assert.Equal(clsVersion.GetScriptLimit, grabbed)
-        Assert.Equal(clsVersion.GetScriptLimit, IO.Directory.GetFiles(IO.Path.Combine(destino, "Tables")).Length)
+        Assert.Equal(clsVersion.GetScriptLimit, IO.Directory.GetFiles(destino, "*.sql", IO.SearchOption.AllDirectories).Length)
     End Sub
 
 End Class

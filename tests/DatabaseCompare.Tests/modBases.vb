@@ -20,7 +20,8 @@ Public Class BasesFixture
             "INSERT INTO lines VALUES (1, 1, 5), (1, 2, 7)")
         CrearBase("base_b", comunes & "CREATE VIEW big_orders AS SELECT id, customer FROM orders WHERE id > 20; " & _
             "INSERT INTO lines VALUES (1, 1, 5); CREATE TABLE refunds (id int)")
-        CrearBase("base_muchas", String.Concat(Enumerable.Range(1, 25).Select(Function(i) "CREATE TABLE t" & i & " (id int); ")))
+        CrearBase("base_muchas", String.Concat(Enumerable.Range(1, 25).Select(Function(i) "CREATE TABLE t" & i & " (id int); ")) & _
+            "CREATE VIEW v1 AS SELECT id FROM t1")
     End Sub
 
     Public Shared Sub CrearBase(ByVal nombre As String, ByVal sql As String)
