@@ -54,7 +54,7 @@ Public Class clsConfig
 
                         Dim oServer As clsServer = clsServer.AddServer(sServerName, tipoLogin, user, pass)
 
-                        For Each database As XmlNode In child.SelectSingleNode("Databases").ChildNodes
+                        For Each database As XmlNode In child.SelectNodes("Databases/Database")
                             If database.Name = "Database" Then
                                 Dim sDatabaseName As String = STR_FromHex(database.SelectSingleNode("Name").InnerText)
                                 Dim rutaFolder As String = STR_FromHex(database.SelectSingleNode("RutaFolder").InnerText)

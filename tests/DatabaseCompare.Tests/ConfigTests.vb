@@ -29,6 +29,21 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
+    Public Sub AServerWithNoDatabasesLoadsAgain()
+        ' Refresh on a server with only system databases saves it with no <Databases>.
+        clsServer.AddServer("srv0", LoginType.UserPass, "sa", "pw")
+        clsConfig.GuardarConnStrings()
+
+        clsServer.ClearServerList()
+        clsConfig.CargarConnStrings()
+
+        Dim srv0 As clsServer = clsServer.GetServer("srv0")
+        Assert.Equal("sa", srv0.GetUser)
+        Assert.Equal("pw", srv0.GetPass)
+        Assert.Empty(srv0.GetDatabaseList)
+    End Sub
+
+    <Fact>
     Public Sub ConfigurationOkSavesTheTypedPathsAcrossARestart()
         clsConfig.SetDefaultTempFolder()
         Al(Of frmConfig)(Sub(f)
