@@ -15,10 +15,14 @@ Public Class clsColumnaTabla
     End Sub
 
     Public Function GetScript() As String
-        Dim sScript As String = vbTab & COLUMN_NAME & " "
+        Dim sScript As String = vbTab & SQL_CnvNombre(COLUMN_NAME) & " "
         sScript &= UCase(DATA_TYPE)
 
-        If CHARACTER_MAXIMUM_LENGTH > 0 Then
+        ' The max types report -1, and xml too, which takes no length; text, ntext and image
+        ' report their largest size, and take none either.
+        If CHARACTER_MAXIMUM_LENGTH = -1 And UCase(DATA_TYPE) <> "XML" Then
+            sScript &= "(MAX)"
+        ElseIf CHARACTER_MAXIMUM_LENGTH > 0 And InStr(" TEXT NTEXT IMAGE ", " " & UCase(DATA_TYPE) & " ") = 0 Then
             sScript &= "(" & CHARACTER_MAXIMUM_LENGTH & ")"
         End If
 

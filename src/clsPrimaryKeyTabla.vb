@@ -37,7 +37,7 @@ Public Class clsPrimaryKeyTabla
     End Function
 
     Public Function GetScript() As String
-        Return vbTab & "CONSTRAINT " & nombre & " PRIMARY KEY (" & String.Join(", ", lstColumnas) & ")"
+        Return vbTab & "CONSTRAINT " & SQL_CnvNombre(nombre) & " PRIMARY KEY (" & String.Join(", ", lstColumnas.Select(AddressOf SQL_CnvNombre)) & ")"
     End Function
 
 End Class

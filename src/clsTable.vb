@@ -37,7 +37,7 @@ Public Class clsTable
 
         Dim oTable As New clsTable(name, cnn)
 
-        sbRetorno.Append("CREATE TABLE " & name & vbCrLf)
+        sbRetorno.Append("CREATE TABLE " & SQL_CnvNombre(name) & vbCrLf)
         sbRetorno.Append("(" & vbCrLf)
 
         Dim idx As Integer = 0

@@ -108,6 +108,15 @@ Public Module modFunctions
         SQL_CnvStr = str
     End Function
 
+    ' ====================================================================
+    '	Procedure : SQL_CnvNombre
+    '	Purpose   : Prepara el nombre de una tabla, columna o constraint entre corchetes
+    ' ====================================================================
+    Public Function SQL_CnvNombre(ByVal nombre As String) As String
+        ' Closing brackets are doubled so the name stays one identifier, e.g. a]b becomes [a]]b].
+        Return "[" & Replace(nombre, "]", "]]") & "]"
+    End Function
+
 
     ' ====================================================================
     '	Procedure : STR_FromHex                 

@@ -56,3 +56,12 @@ LANGUAGE sql STABLE AS $$
     ORDER BY d.k, d.oid, l.n
 $$;
 GRANT SELECT ON ALL TABLES IN SCHEMA dbo TO PUBLIC;
+
+-- CHARACTER_MAXIMUM_LENGTH as SQL Server gives it: -1 for the max types (a varchar with no length)
+-- and xml, 2147483647 for text; otherwise PostgreSQL's own rule. The column's domain takes no -1 unless
+-- its check goes.
+ALTER DOMAIN information_schema.cardinal_number DROP CONSTRAINT IF EXISTS cardinal_number_domain_check;
+CREATE OR REPLACE FUNCTION information_schema._pg_char_max_length(typid oid, typmod integer) RETURNS integer
+LANGUAGE sql IMMUTABLE PARALLEL SAFE STRICT
+RETURN CASE WHEN typid = 25 THEN 2147483647 WHEN typid = 142 OR (typid = 1043 AND typmod = -1) THEN -1
+    WHEN typmod = -1 THEN NULL WHEN typid IN (1042, 1043) THEN typmod - 4 WHEN typid IN (1560, 1562) THEN typmod END;

@@ -57,7 +57,7 @@ Public Class CompareTests
         Assert.True(IO.File.Exists(IO.Path.Combine(data2, "Tables", "refunds.sql")))
 
         Assert.Contains("--- " & data1 & "/Tables/refunds.sql", diferencias)
-        Assert.Contains("+CREATE TABLE refunds", diferencias)
+        Assert.Contains("+CREATE TABLE [refunds]", diferencias)
         Assert.Contains("-  WHERE orders.id > 10;" & vbLf & "+  WHERE orders.id > 20;", diferencias)
         Assert.DoesNotContain("Tables/orders.sql", diferencias)
         Assert.Empty(Mensajes)
@@ -93,7 +93,7 @@ Public Class CompareTests
 
         Dim filas = From item As ListViewItem In Forms.frmRowCount.lst.Items
                     Select String.Join(" ", From s As ListViewItem.ListViewSubItem In item.SubItems Select s.Text)
-        Assert.Equal({"lines 2 1 Distinct", "orders 3 3 Same", "refunds N/A 0 N/A"}, filas.ToArray())
+        Assert.Equal({"order lines 2 1 Distinct", "orders 3 3 Same", "refunds N/A 0 N/A"}, filas.ToArray())
         Assert.Equal("Comparison completed", Forms.frmRowCount.lblStatus.Text)
         Assert.Empty(Mensajes)
         Forms.frmRowCount.cmdCancel.PerformClick()

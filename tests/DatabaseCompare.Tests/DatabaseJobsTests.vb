@@ -43,9 +43,14 @@ Public Class DatabaseJobsTests
 
         Assert.Equal(5, grabbed)
         Dim tabla As String = IO.File.ReadAllText(IO.Path.Combine(destino, "Tables", "orders.sql"))
-        Assert.StartsWith("CREATE TABLE orders" & vbCrLf & "(" & vbCrLf & vbTab & "id INTEGER NOT NULL IDENTITY(1,1), " & vbCrLf, tabla)
-        Assert.Contains(vbTab & "customer CHARACTER VARYING(40) NOT NULL, " & vbCrLf & vbTab & "note TEXT NULL, " & vbCrLf & vbTab & "CONSTRAINT orders_pkey PRIMARY KEY (id)" & vbCrLf & ")", tabla)
-        Assert.Contains(vbTab & "CONSTRAINT pk_lines PRIMARY KEY (order_id, line)", IO.File.ReadAllText(IO.Path.Combine(destino, "Tables", "lines.sql")))
+        Assert.StartsWith("CREATE TABLE [orders]" & vbCrLf & "(" & vbCrLf, tabla)
+        ' text and xml take no length, and a varchar with none is varchar(max).
+        For Each columna As String In {"[id] INTEGER NOT NULL IDENTITY(1,1)", "[customer] CHARACTER VARYING(40) NOT NULL", "[note] TEXT NULL", "[memo] CHARACTER VARYING(MAX) NULL", "[doc] XML NULL"}
+            Assert.Contains(vbTab & columna & ", " & vbCrLf, tabla)
+        Next
+        Assert.EndsWith(vbTab & "CONSTRAINT [orders_pkey] PRIMARY KEY ([id])" & vbCrLf & ")" & Environment.NewLine, tabla)
+        Assert.StartsWith("CREATE TABLE [order lines]" & vbCrLf, IO.File.ReadAllText(IO.Path.Combine(destino, "Tables", "order lines.sql")))
+        Assert.Contains(vbTab & "CONSTRAINT [pk_lines] PRIMARY KEY ([order], [line])", IO.File.ReadAllText(IO.Path.Combine(destino, "Tables", "order lines.sql")))
         Assert.Equal("CREATE VIEW big_orders AS" & vbLf & " SELECT orders.id," & vbLf & "    orders.customer" & vbLf & "   FROM orders" & vbLf & "  WHERE orders.id > 10;" & vbLf & Environment.NewLine, _
             IO.File.ReadAllText(IO.Path.Combine(destino, "Views", "big_orders.sql")))
         Assert.StartsWith("CREATE OR REPLACE FUNCTION public.twice(x integer)" & vbLf, IO.File.ReadAllText(IO.Path.Combine(destino, "Functions", "twice.sql")))

@@ -11,15 +11,15 @@ Public Class BasesFixture
     Public Shared ReadOnly Clave As String = If(Environment.GetEnvironmentVariable("DBCOMPARE_PASS"), "dbcompare")
 
     Public Sub New()
-        Dim comunes As String = "CREATE TABLE orders (id serial PRIMARY KEY, customer varchar(40) NOT NULL, note text); " & _
-            "CREATE TABLE lines (order_id int NOT NULL, line int NOT NULL, qty int, CONSTRAINT pk_lines PRIMARY KEY (order_id, line)); " & _
+        Dim comunes As String = "CREATE TABLE orders (id serial PRIMARY KEY, customer varchar(40) NOT NULL, note text, memo varchar, doc xml); " & _
+            "CREATE TABLE ""order lines"" (""order"" int NOT NULL, line int NOT NULL, qty int, CONSTRAINT pk_lines PRIMARY KEY (""order"", line)); " & _
             "CREATE FUNCTION twice(x int) RETURNS int LANGUAGE sql AS 'SELECT x * 2'; " & _
             "CREATE PROCEDURE touch() LANGUAGE sql AS 'SELECT 1'; " & _
             "INSERT INTO orders (customer) VALUES ('ann'), ('bob'), ('cid'); "
         CrearBase("base_a", comunes & "CREATE VIEW big_orders AS SELECT id, customer FROM orders WHERE id > 10; " & _
-            "INSERT INTO lines VALUES (1, 1, 5), (1, 2, 7)")
+            "INSERT INTO ""order lines"" VALUES (1, 1, 5), (1, 2, 7)")
         CrearBase("base_b", comunes & "CREATE VIEW big_orders AS SELECT id, customer FROM orders WHERE id > 20; " & _
-            "INSERT INTO lines VALUES (1, 1, 5); CREATE TABLE refunds (id int)")
+            "INSERT INTO ""order lines"" VALUES (1, 1, 5); CREATE TABLE refunds (id int)")
         CrearBase("base_muchas", String.Concat(Enumerable.Range(1, 25).Select(Function(i) "CREATE TABLE t" & i & " (id int); ")) & _
             "CREATE VIEW v1 AS SELECT id FROM t1")
     End Sub
