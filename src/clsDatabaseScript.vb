@@ -18,12 +18,12 @@ Public MustInherit Class clsDatabaseScript
                     Kill(aryFi(0).FullName)
                     aryFi = di.GetFiles("*.sql")
                 Catch ex As Exception
-                    Exit While
+                    Throw
                 End Try
 
             End While
         Catch ex1 As Exception
-
+            Throw
         End Try
     End Sub
 

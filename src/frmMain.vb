@@ -229,7 +229,9 @@ Public Class frmMain
             EndAction()
 
         Catch ex As Exception
-            ' Any failure is reported and then falls through to re-enable the button.
+            ' Any failure resets the state label, is reported, and then falls through to re-enable
+            ' the button.
+            TerminaProceso()
             MessageBox.Show("Error: " & ex.Message)
         End Try
 

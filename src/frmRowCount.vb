@@ -53,9 +53,9 @@ Public Class frmRowCount
         Dim rc1 As String = ""
         Dim rc2 As String = ""
         Dim item As New ListViewItem
+        Dim cnn1 As New SqlConnection
+        Dim cnn2 As New SqlConnection
         Try
-            Dim cnn1 As New SqlConnection
-            Dim cnn2 As New SqlConnection
             'connect and get tables
             cnn1.ConnectionString = cnnStr1
             cnn1.Open()
@@ -96,6 +96,8 @@ Public Class frmRowCount
             sta("Comparison completed")
         Catch ex As Exception
             sta("Error: " & ex.Message)
+            cnn1.Close()
+            cnn2.Close()
         End Try
         cmdCancel.Enabled = True
     End Sub
