@@ -18,9 +18,9 @@ Public Class clsColumnaTabla
         Dim sScript As String = vbTab & SQL_CnvNombre(COLUMN_NAME) & " "
         sScript &= UCase(DATA_TYPE)
 
-        ' The max types report -1, and xml too, which takes no length; text, ntext and image
-        ' report their largest size, and take none either.
-        If CHARACTER_MAXIMUM_LENGTH = -1 And UCase(DATA_TYPE) <> "XML" Then
+        ' The max types report -1, and xml and the spatial types too, which take no length; text,
+        ' ntext and image report their largest size, and take none either.
+        If CHARACTER_MAXIMUM_LENGTH = -1 And InStr(" XML GEOGRAPHY GEOMETRY ", " " & UCase(DATA_TYPE) & " ") = 0 Then
             sScript &= "(MAX)"
         ElseIf CHARACTER_MAXIMUM_LENGTH > 0 And InStr(" TEXT NTEXT IMAGE ", " " & UCase(DATA_TYPE) & " ") = 0 Then
             sScript &= "(" & CHARACTER_MAXIMUM_LENGTH & ")"
