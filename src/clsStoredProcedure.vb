@@ -27,7 +27,7 @@ Public Class clsStoredProcedure
 
     Public Shared Function GetScript(ByVal cnn As SqlConnection, ByVal name As String) As String
         Dim sSQL As String
-        sSQL = " EXEC('sp_helptext ' + '[" & Replace(Replace(name, "]", "]]"), "'", "''") & "]' + '')"
+        sSQL = " EXEC('sp_helptext ' + '" & Replace(SQL_CnvNombre(name), "'", "''") & "' + '')"
 
         Dim dt As DataTable = DB_DataTable(sSQL, cnn)
         Dim dr As DataRow

@@ -134,9 +134,7 @@ Public Class frmRowCount
     ' ====================================================================
     Public Function GetRowCount(ByVal table As String, ByVal cnn As SqlConnection) As String
         Try
-            ' Closing brackets are doubled so the name stays one quoted identifier, e.g. a]b
-            ' becomes [a]]b].
-            Dim sql As String = " select count(*) from " & "[" & Replace(table, "]", "]]") & "]"
+            Dim sql As String = " select count(*) from " & SQL_CnvNombre(table)
             ' Errors are not shown here. A failed or empty query returns N/A.
             If Not IsNothing(DB_Scalar(sql, cnn, False)) Then
                 Return DB_Scalar(sql, cnn, False)
