@@ -30,7 +30,7 @@ Partial Class frmConfig
         Me.GroupBox2 = New System.Windows.Forms.GroupBox
         Me.txtWinMerge = New System.Windows.Forms.TextBox
         Me.cmdDetectWinMerge = New System.Windows.Forms.Button
-        Me.txtBrowseWinMerge = New System.Windows.Forms.Button
+        Me.cmdBrowseWinMerge = New System.Windows.Forms.Button
         Me.Label1 = New System.Windows.Forms.Label
         Me.lnkWinMerge = New System.Windows.Forms.LinkLabel
         Me.GroupBox1.SuspendLayout()
@@ -90,7 +90,7 @@ Partial Class frmConfig
         Me.GroupBox2.Controls.Add(Me.Label1)
         Me.GroupBox2.Controls.Add(Me.txtWinMerge)
         Me.GroupBox2.Controls.Add(Me.cmdDetectWinMerge)
-        Me.GroupBox2.Controls.Add(Me.txtBrowseWinMerge)
+        Me.GroupBox2.Controls.Add(Me.cmdBrowseWinMerge)
         Me.GroupBox2.Location = New System.Drawing.Point(11, 69)
         Me.GroupBox2.Margin = New System.Windows.Forms.Padding(2)
         Me.GroupBox2.Name = "GroupBox2"
@@ -116,14 +116,14 @@ Partial Class frmConfig
         Me.cmdDetectWinMerge.Text = "Detect"
         Me.cmdDetectWinMerge.UseVisualStyleBackColor = True
         '
-        'txtBrowseWinMerge
+        'cmdBrowseWinMerge
         '
-        Me.txtBrowseWinMerge.Location = New System.Drawing.Point(232, 18)
-        Me.txtBrowseWinMerge.Name = "txtBrowseWinMerge"
-        Me.txtBrowseWinMerge.Size = New System.Drawing.Size(69, 23)
-        Me.txtBrowseWinMerge.TabIndex = 1
-        Me.txtBrowseWinMerge.Text = "Browse"
-        Me.txtBrowseWinMerge.UseVisualStyleBackColor = True
+        Me.cmdBrowseWinMerge.Location = New System.Drawing.Point(232, 18)
+        Me.cmdBrowseWinMerge.Name = "cmdBrowseWinMerge"
+        Me.cmdBrowseWinMerge.Size = New System.Drawing.Size(69, 23)
+        Me.cmdBrowseWinMerge.TabIndex = 1
+        Me.cmdBrowseWinMerge.Text = "Browse"
+        Me.cmdBrowseWinMerge.UseVisualStyleBackColor = True
         '
         'Label1
         '
@@ -173,7 +173,7 @@ Partial Class frmConfig
     Friend WithEvents cmdAceptar As System.Windows.Forms.Button
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents cmdDetectWinMerge As System.Windows.Forms.Button
-    Friend WithEvents txtBrowseWinMerge As System.Windows.Forms.Button
+    Friend WithEvents cmdBrowseWinMerge As System.Windows.Forms.Button
     Friend WithEvents txtWinMerge As System.Windows.Forms.TextBox
     Friend WithEvents txtFolder As System.Windows.Forms.TextBox
     Friend WithEvents lnkWinMerge As System.Windows.Forms.LinkLabel

@@ -45,7 +45,7 @@ Public Class frmConfig
         End If
     End Sub
 
-    Private Sub txtBrowseWinMerge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtBrowseWinMerge.Click
+    Private Sub cmdBrowseWinMerge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowseWinMerge.Click
         Dim ruta As String = ""
         If clsFunciones.BrowseFile("EXE|*.exe", ruta) Then
             txtWinMerge.Text = ruta
