@@ -200,7 +200,7 @@ Public Class frmMain
                     rutaWrite = IO.Path.Combine(rutaWrite, "data" & currDat)
 
                     'Se guarda la ruta de resultado para usarla con winmerge
-                    rutas(currDat) = rutaWrite.ToCharArray
+                    rutas(currDat) = rutaWrite
 
                     If Not objDat.GeneraScriptsTextFile(seleccionados, currDat, rutaWrite, False, limit) Then
                         TerminaProceso()

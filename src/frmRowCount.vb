@@ -61,7 +61,6 @@ Public Class frmRowCount
             cnn1.Open()
             sta("Getting tables from " & server1)
             dt1 = GetTables(cnn1)
-            cnn2 = New SqlConnection
             cnn2.ConnectionString = cnnStr2
             cnn2.Open()
             sta("Getting tables from " & server2)
@@ -70,7 +69,6 @@ Public Class frmRowCount
             ' Each table is counted on both servers. A table missing on one side fails its count
             ' there and yields N/A.
             For Each table In c
-                item = New ListViewItem
                 item = lst.Items.Add(table)
                 sta("Getting row count from " & table & " on " & server1)
                 rc1 = GetRowCount(table, cnn1)

@@ -19,8 +19,6 @@ Public Module modFunctions
     End Function
     Public Function DB_GetDS(ByVal sql As String, ByVal cnn As SqlClient.SqlConnection, Optional ByVal MuestraErrores As Boolean = True) As DataSet
         Dim ds As New DataSet
-        Dim dummy As String
-        dummy = CurDir()
         Dim da As New SqlDataAdapter(sql, cnn)
         ' Any failure returns Nothing. With MuestraErrores the full exception text is shown first.
         Try
